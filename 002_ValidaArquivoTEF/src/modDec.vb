@@ -92,6 +92,56 @@ Module modDec
 		Dim Total As Integer
 	End Structure
 
+	''' <summary>
+	''' Record 10 cut at the positions of fields 2 to 13 in LoadTR. Value keeps the whole line.
+	''' </summary>
+	Structure TYP_TR10
+		Dim Value As String
+		Dim CNPJ As String
+		Dim IE As String
+		Dim NomeAdministradora As String
+		Dim VersaoLayout As String
+		Dim Municipio As String
+		Dim UF As String
+		Dim FAX As String
+		Dim DataInicial As String
+		Dim DataFinal As String
+		Dim IDConvenio As String
+		Dim IDNatOperacao As String
+		Dim FinalidadeArquivo As String
+
+		Sub LSet(ByVal sLinha As String)
+			Value = sLinha
+			CNPJ = Mid(sLinha, 3, 14)
+			IE = Mid(sLinha, 17, 14)
+			NomeAdministradora = Mid(sLinha, 31, 33)
+			VersaoLayout = Mid(sLinha, 64, 2)
+			Municipio = Mid(sLinha, 66, 30)
+			UF = Mid(sLinha, 96, 2)
+			FAX = Mid(sLinha, 98, 10)
+			DataInicial = Mid(sLinha, 108, 8)
+			DataFinal = Mid(sLinha, 116, 8)
+			IDConvenio = Mid(sLinha, 124, 1)
+			IDNatOperacao = Mid(sLinha, 125, 1)
+			FinalidadeArquivo = Mid(sLinha, 126, 1)
+		End Sub
+	End Structure
+
+	''' <summary>
+	''' Record 11 with the fields 16 and 17 of LoadTR. Value keeps the whole line.
+	''' </summary>
+	Structure TYP_TR11
+		Dim Value As String
+		Dim Numero As String
+		Dim Complemento As String
+
+		Sub LSet(ByVal sLinha As String)
+			Value = sLinha
+			Numero = Mid(sLinha, 37, 5)
+			Complemento = Mid(sLinha, 42, 22)
+		End Sub
+	End Structure
+
 #End Region
 
 	''' <summary>

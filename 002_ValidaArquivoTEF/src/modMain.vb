@@ -7,6 +7,7 @@ Partial Module modMain
     Public xwErro As XmlWriter
     Private Const sNomeClasse As String = "modMain"
     Declare Function CheckIE Lib "DllInscE32.dll" Alias "ConsisteInscricaoEstadual" (ByVal sInscricao_CGCTE As String, ByVal sUF As String) As Short
+    Declare Function VersaoGerarMidiaTED Lib "GerarMidiaTED.dll" (ByRef sVersao As String, ByVal sParametro As String, ByVal iTamanho As Integer) As Integer
 
     ''' <summary>
     ''' Call this before any checking routine. RegistraErro writes into xwErro, and sbErro only
