@@ -1731,8 +1731,8 @@ ProxReg:
 
                                 If Not IsNumeric(oValue) Or InStr(1, oValue, " ") > 0 Then
                                     'eh preciso checar se contem brancos no numerico
-                                    'Brancos em campos numericos = 52
-                                    Call AddErr(Rec, 0, ERR_TYPE.Rejeicao, 52, Tipo, Value, i)
+                                    'Brancos em campos numericos = 62
+                                    Call AddErr(Rec, 0, ERR_TYPE.Rejeicao, 62, Tipo, Value, i)
                                     bContinua = True
                                 Else
 
