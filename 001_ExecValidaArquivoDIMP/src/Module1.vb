@@ -71,11 +71,15 @@ Public Class Module1
         iTempo = Now
         ' This blocks until the validator returns, while countup prints once a second on its own
         ' thread.
-        resultado = ValidadorDIMP(aNomeArquivo, aNivelLog, aArquivoLog, aTamanhoMaximoArquivoLog)
-        fTempo = Now
-        ' DateDiff counts second boundaries crossed, so 10:00:00.9 to 10:00:01.1 yields 1.
-        tempoDeExecucao = DateDiff(DateInterval.Second, iTempo, fTempo)
-        thread.Abort()
+        Try
+            resultado = ValidadorDIMP(aNomeArquivo, aNivelLog, aArquivoLog, aTamanhoMaximoArquivoLog)
+            fTempo = Now
+            ' DateDiff counts second boundaries crossed, so 10:00:00.9 to 10:00:01.1 yields 1.
+            tempoDeExecucao = DateDiff(DateInterval.Second, iTempo, fTempo)
+        Finally
+            ' The counter stops even when the call throws, or its thread keeps the process alive.
+            thread.Abort()
+        End Try
         Console.WriteLine("Tempo transcorrido: " & tempoDeExecucao & " segundos.")
         Close()
     End Sub
