@@ -143,6 +143,11 @@ Public Class ValidadorTEFTests
 
         Dim foraDeOrdem = Valida(R10, R11, R65(1), Troca(R65(2), 3, "00000000000191"), R66(20000), R90(2, 1, 6))
         TemRejeicao(foraDeOrdem, 4, "65", "Registro 65 fora de ordem. CNPJ/CPF ou IE diferente do registro 65 anterior")
+
+        ' A non-numeric period ends the read through its exception; the file must be closed all the same.
+        Dim semPeriodo As String = Grava({R10, R11, Troca(R65(1), 31, "2024AB15"), R66(10000), R90(1, 1, 5)})
+        Assert.NotNull(XDocument.Parse(New ValidadorTEF().ValidaAquivoTEF(semPeriodo)).Root.Element("LOG_ERROS"))
+        IO.File.Open(semPeriodo, IO.FileMode.Open, IO.FileAccess.ReadWrite, IO.FileShare.None).Dispose()
     End Sub
 
     <Fact>

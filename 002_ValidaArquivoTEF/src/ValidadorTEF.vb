@@ -661,7 +661,7 @@ Public Class ValidadorTEF
                                         ' Mark '1' adds the amount to Credito and '2' adds it to
                                         ' Debito. The 66 checks read Credito with GetSum type 1
                                         ' and Debito with type 0, so both sides must change
-                                        ' together. A non-numeric amount at 59 makes CDbl throw,
+                                        ' together. A non-numeric period at 31 makes CDbl throw,
                                         ' and the Catch then ends the whole run.
                                         Case "1"
                                             'inclui no acumulador o periodo
@@ -1024,6 +1024,7 @@ ProxReg:
             oMunIbge = Nothing
 
         Catch ex As Exception
+            FileClose(file)
             Texto = "pFilePath=" & pFilePath & vbNewLine & _
                     "sRow=" & sRow & vbNewLine & _
                     "i=" & CStr(n)
