@@ -64,6 +64,9 @@ Partial Module modMain
             End If
             If iPos1 > 0 Then
                 sData = Mid(sValue, iPos1, iLenn)
+                ' A two-digit year takes its century from DateSerial (00-29 as 2000-2029, 30-99 as
+                ' 1930-1999), so the year checks below read four digits.
+                If iLenn = 2 And sData Like "##" Then sData = CStr(Year(DateSerial(CInt(sData), 1, 1)))
                 iPos1 = InStr(1, sFormat, "mm", CompareMethod.Binary)
                 If iPos1 > 0 Then
                     sData = sData & "-" & Mid(sValue, iPos1, 2)
