@@ -1183,7 +1183,7 @@ ProxReg:
 
             oFile.UFCGCTE = ""
 
-            srArquivo = New StreamReader(oFile.PathName, System.Text.Encoding.UTF7)
+            srArquivo = New StreamReader(oFile.PathName, System.Text.Encoding.Default)
 
             ' ReadLine returns Nothing at end of file, and Left and Len treat Nothing as an empty
             ' string. An empty file therefore gets error 50.
@@ -1433,6 +1433,7 @@ ProxReg:
             srArquivo.Close()
 
         Catch ex As Exception
+            If srArquivo IsNot Nothing Then srArquivo.Close()
             Call RegistraErro(My.Application.Info.Title, sNomeClasse, System.Reflection.MethodBase.GetCurrentMethod.Name, "", "", Err.Number, ex.Message, Err.Source, Erl)
             Throw New System.ApplicationException(ex.Message, ex.InnerException)
         End Try

@@ -258,7 +258,7 @@ exit_function:
 
 
     Public Function GetBuild() As String
-        GetBuild = "Build " & My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & "." & My.Application.Info.Version.Revision
+        GetBuild = "Build " & My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & "." & My.Application.Info.Version.Build
     End Function
 
     Public Function GetVersionGM() As String
