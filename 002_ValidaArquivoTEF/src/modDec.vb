@@ -18,10 +18,6 @@ Module modDec
 
 #Region "Enumeracoes"
 
-	''' <summary>
-	''' LoadTR writes ErrType as the bare numbers 1 and 2. These values must stay 1 for a warning
-	''' and 2 for a rejection.
-	''' </summary>
 	Enum ERR_TYPE
 		Advertencia = 1
 		Rejeicao = 2
@@ -212,8 +208,7 @@ Module modDec
 			pFields(01).HasDomain = False
 			pFields(01).Obrigatorio = True
 			pFields(01).Disabled = True
-			' 2 is ERR_TYPE.Rejeicao and 1 is ERR_TYPE.Advertencia.
-			pFields(01).ErrType = 2
+			pFields(01).ErrType = ERR_TYPE.Rejeicao
 
 			pFields(02).Tipo = "10"
 			' Positions 3 to 16 inclusive give 16 - 3 + 1 = 14 characters, which matches Tamanho.
@@ -226,7 +221,7 @@ Module modDec
 			pFields(02).HasDomain = False
 			pFields(02).Obrigatorio = True
 			pFields(02).Disabled = False
-			pFields(02).ErrType = 2
+			pFields(02).ErrType = ERR_TYPE.Rejeicao
 
 			pFields(03).Tipo = "10"
 			pFields(03).Denominacao = "IE"
@@ -238,7 +233,7 @@ Module modDec
 			pFields(03).HasDomain = False
 			pFields(03).Obrigatorio = False
 			pFields(03).Disabled = False
-			pFields(03).ErrType = 2
+			pFields(03).ErrType = ERR_TYPE.Rejeicao
 
 			pFields(04).Tipo = "10"
 			pFields(04).Denominacao = "Nome da Administradora"
@@ -250,7 +245,7 @@ Module modDec
 			pFields(04).HasDomain = False
 			pFields(04).Obrigatorio = True
 			pFields(04).Disabled = False
-			pFields(04).ErrType = 2
+			pFields(04).ErrType = ERR_TYPE.Rejeicao
 
 			pFields(05).Tipo = "10"
 			' ConteudoFixo holds the exact text the field must carry. An empty string means the
@@ -264,7 +259,7 @@ Module modDec
 			pFields(05).HasDomain = False
 			pFields(05).Obrigatorio = True
 			pFields(05).Disabled = False
-			pFields(05).ErrType = 2
+			pFields(05).ErrType = ERR_TYPE.Rejeicao
 
 			pFields(06).Tipo = "10"
 			pFields(06).Denominacao = "Município"
@@ -276,7 +271,7 @@ Module modDec
 			pFields(06).HasDomain = False
 			pFields(06).Obrigatorio = True
 			pFields(06).Disabled = False
-			pFields(06).ErrType = 2
+			pFields(06).ErrType = ERR_TYPE.Rejeicao
 
 			pFields(07).Tipo = "10"
 			pFields(07).Denominacao = "Unidade da Federação"
@@ -290,7 +285,7 @@ Module modDec
 			pFields(07).HasDomain = True
 			pFields(07).Obrigatorio = True
 			pFields(07).Disabled = False
-			pFields(07).ErrType = 2
+			pFields(07).ErrType = ERR_TYPE.Rejeicao
 
 			pFields(08).Tipo = "10"
 			pFields(08).Denominacao = "Fax"
@@ -302,7 +297,7 @@ Module modDec
 			pFields(08).HasDomain = False
 			pFields(08).Obrigatorio = False
 			pFields(08).Disabled = False
-			pFields(08).ErrType = 2
+			pFields(08).ErrType = ERR_TYPE.Rejeicao
 
 			pFields(09).Tipo = "10"
 			pFields(09).Denominacao = "Data Inicial"
@@ -314,7 +309,7 @@ Module modDec
 			pFields(09).HasDomain = False
 			pFields(09).Obrigatorio = True
 			pFields(09).Disabled = False
-			pFields(09).ErrType = 2
+			pFields(09).ErrType = ERR_TYPE.Rejeicao
 
 			pFields(10).Tipo = "10"
 			pFields(10).Denominacao = "Data Final"
@@ -326,7 +321,7 @@ Module modDec
 			pFields(10).HasDomain = False
 			pFields(10).Obrigatorio = True
 			pFields(10).Disabled = False
-			pFields(10).ErrType = 2
+			pFields(10).ErrType = ERR_TYPE.Rejeicao
 
 			pFields(11).Tipo = "10"
 			pFields(11).Denominacao = "Código Identificação do Convênio"
@@ -338,7 +333,7 @@ Module modDec
 			pFields(11).HasDomain = False
 			pFields(11).Obrigatorio = True
 			pFields(11).Disabled = False
-			pFields(11).ErrType = 2
+			pFields(11).ErrType = ERR_TYPE.Rejeicao
 
 			pFields(12).Tipo = "10"
 			pFields(12).Denominacao = "Código Natureza das Operações"
@@ -350,7 +345,7 @@ Module modDec
 			pFields(12).HasDomain = True
 			pFields(12).Obrigatorio = True
 			pFields(12).Disabled = False
-			pFields(12).ErrType = 2
+			pFields(12).ErrType = ERR_TYPE.Rejeicao
 
 			pFields(13).Tipo = "10"
 			pFields(13).Denominacao = "Código Finalidade do Arquivo"
@@ -362,7 +357,7 @@ Module modDec
 			pFields(13).HasDomain = True
 			pFields(13).Obrigatorio = True
 			pFields(13).Disabled = False
-			pFields(13).ErrType = 2
+			pFields(13).ErrType = ERR_TYPE.Rejeicao
 
 			'TR11
 			pFields(14).Tipo = "11"
@@ -376,7 +371,7 @@ Module modDec
 			pFields(14).HasDomain = False
 			pFields(14).Obrigatorio = True
 			pFields(14).Disabled = True
-			pFields(14).ErrType = 2
+			pFields(14).ErrType = ERR_TYPE.Rejeicao
 
 			pFields(15).Tipo = "11"
 			pFields(15).Denominacao = "Logradouro"
@@ -388,7 +383,7 @@ Module modDec
 			pFields(15).HasDomain = False
 			pFields(15).Obrigatorio = True
 			pFields(15).Disabled = False
-			pFields(15).ErrType = 2
+			pFields(15).ErrType = ERR_TYPE.Rejeicao
 
 			pFields(16).Tipo = "11"
 			pFields(16).Denominacao = "Número"
@@ -400,7 +395,7 @@ Module modDec
 			pFields(16).HasDomain = False
 			pFields(16).Obrigatorio = False
 			pFields(16).Disabled = False
-			pFields(16).ErrType = 2
+			pFields(16).ErrType = ERR_TYPE.Rejeicao
 
 			pFields(17).Tipo = "11"
 			pFields(17).Denominacao = "Complemento do Logradouro"
@@ -412,7 +407,7 @@ Module modDec
 			pFields(17).HasDomain = False
 			pFields(17).Obrigatorio = False
 			pFields(17).Disabled = True
-			pFields(17).ErrType = 2
+			pFields(17).ErrType = ERR_TYPE.Rejeicao
 
 			pFields(18).Tipo = "11"
 			pFields(18).Denominacao = "Bairro"
@@ -424,7 +419,7 @@ Module modDec
 			pFields(18).HasDomain = False
 			pFields(18).Obrigatorio = False
 			pFields(18).Disabled = True
-			pFields(18).ErrType = 2
+			pFields(18).ErrType = ERR_TYPE.Rejeicao
 
 			pFields(19).Tipo = "11"
 			pFields(19).Denominacao = "CEP"
@@ -436,7 +431,7 @@ Module modDec
 			pFields(19).HasDomain = False
 			pFields(19).Obrigatorio = True
 			pFields(19).Disabled = False
-			pFields(19).ErrType = 2
+			pFields(19).ErrType = ERR_TYPE.Rejeicao
 
 			pFields(20).Tipo = "11"
 			pFields(20).Denominacao = "Nome do Contato"
@@ -448,7 +443,7 @@ Module modDec
 			pFields(20).HasDomain = False
 			pFields(20).Obrigatorio = True
 			pFields(20).Disabled = False
-			pFields(20).ErrType = 2
+			pFields(20).ErrType = ERR_TYPE.Rejeicao
 
 			pFields(21).Tipo = "11"
 			pFields(21).Denominacao = "Telefone"
@@ -460,7 +455,7 @@ Module modDec
 			pFields(21).HasDomain = False
 			pFields(21).Obrigatorio = True
 			pFields(21).Disabled = False
-			pFields(21).ErrType = 2
+			pFields(21).ErrType = ERR_TYPE.Rejeicao
 
 			'TR65
 			pFields(22).Tipo = "65"
@@ -474,7 +469,7 @@ Module modDec
 			pFields(22).HasDomain = False
 			pFields(22).Obrigatorio = True
 			pFields(22).Disabled = True
-			pFields(22).ErrType = 2
+			pFields(22).ErrType = ERR_TYPE.Rejeicao
 
 			pFields(23).Tipo = "65"
 			pFields(23).Denominacao = "CNPJ/CPF"
@@ -486,7 +481,7 @@ Module modDec
 			pFields(23).HasDomain = False
 			pFields(23).Obrigatorio = True
 			pFields(23).Disabled = False
-			pFields(23).ErrType = 2
+			pFields(23).ErrType = ERR_TYPE.Rejeicao
 
 			pFields(24).Tipo = "65"
 			pFields(24).Denominacao = "IE"
@@ -498,7 +493,7 @@ Module modDec
 			pFields(24).HasDomain = False
 			pFields(24).Obrigatorio = False
 			pFields(24).Disabled = False
-			pFields(24).ErrType = 2
+			pFields(24).ErrType = ERR_TYPE.Rejeicao
 
 			pFields(25).Tipo = "65"
 			pFields(25).Denominacao = "Data da Operação"
@@ -510,7 +505,7 @@ Module modDec
 			pFields(25).HasDomain = False
 			pFields(25).Obrigatorio = True
 			pFields(25).Disabled = False
-			pFields(25).ErrType = 2
+			pFields(25).ErrType = ERR_TYPE.Rejeicao
 
 			pFields(26).Tipo = "65"
 			pFields(26).Denominacao = "Número do Documento"
@@ -523,7 +518,7 @@ Module modDec
 			pFields(26).Obrigatorio = True
 			pFields(26).Disabled = False
 			' This field and fields 30, 31 and 34 are set to warn rather than reject.
-			pFields(26).ErrType = 1
+			pFields(26).ErrType = ERR_TYPE.Advertencia
 
 			pFields(27).Tipo = "65"
 			pFields(27).Denominacao = "Natureza da Operação"
@@ -535,7 +530,7 @@ Module modDec
 			pFields(27).HasDomain = True
 			pFields(27).Obrigatorio = True
 			pFields(27).Disabled = False
-			pFields(27).ErrType = 2
+			pFields(27).ErrType = ERR_TYPE.Rejeicao
 
 			pFields(28).Tipo = "65"
 			pFields(28).Denominacao = "Tipo da Operação"
@@ -547,7 +542,7 @@ Module modDec
 			pFields(28).HasDomain = True
 			pFields(28).Obrigatorio = True
 			pFields(28).Disabled = False
-			pFields(28).ErrType = 2
+			pFields(28).ErrType = ERR_TYPE.Rejeicao
 
 			pFields(29).Tipo = "65"
 			pFields(29).Denominacao = "Valor da Operação"
@@ -559,7 +554,7 @@ Module modDec
 			pFields(29).HasDomain = False
 			pFields(29).Obrigatorio = True
 			pFields(29).Disabled = False
-			pFields(29).ErrType = 2
+			pFields(29).ErrType = ERR_TYPE.Rejeicao
 
 			pFields(30).Tipo = "65"
 			pFields(30).Denominacao = "Modelo de Documento Fiscal"
@@ -571,7 +566,7 @@ Module modDec
 			pFields(30).HasDomain = True
 			pFields(30).Obrigatorio = False
 			pFields(30).Disabled = False
-			pFields(30).ErrType = 1
+			pFields(30).ErrType = ERR_TYPE.Advertencia
 
 			pFields(31).Tipo = "65"
 			pFields(31).Denominacao = "Número do Documento Fiscal"
@@ -583,7 +578,7 @@ Module modDec
 			pFields(31).HasDomain = False
 			pFields(31).Obrigatorio = True
 			pFields(31).Disabled = False
-			pFields(31).ErrType = 1
+			pFields(31).ErrType = ERR_TYPE.Advertencia
 
 			pFields(32).Tipo = "65"
 			pFields(32).Denominacao = "CEP"
@@ -595,7 +590,7 @@ Module modDec
 			pFields(32).HasDomain = False
 			pFields(32).Obrigatorio = True
 			pFields(32).Disabled = False
-			pFields(32).ErrType = 2
+			pFields(32).ErrType = ERR_TYPE.Rejeicao
 
 			pFields(33).Tipo = "65"
 			pFields(33).Denominacao = "Número Lógico do Ponto de Venda"
@@ -607,7 +602,7 @@ Module modDec
 			pFields(33).HasDomain = False
 			pFields(33).Obrigatorio = False
 			pFields(33).Disabled = False
-			pFields(33).ErrType = 2
+			pFields(33).ErrType = ERR_TYPE.Rejeicao
 
 			pFields(34).Tipo = "65"
 			pFields(34).Denominacao = "Brancos"
@@ -619,7 +614,7 @@ Module modDec
 			pFields(34).HasDomain = False
 			pFields(34).Obrigatorio = False
 			pFields(34).Disabled = False
-			pFields(34).ErrType = 1
+			pFields(34).ErrType = ERR_TYPE.Advertencia
 
 			pFields(35).Tipo = "65"
 			pFields(35).Denominacao = "UF do contribuinte"
@@ -631,7 +626,7 @@ Module modDec
 			pFields(35).HasDomain = True
 			pFields(35).Obrigatorio = False
 			pFields(35).Disabled = False
-			pFields(35).ErrType = 2
+			pFields(35).ErrType = ERR_TYPE.Rejeicao
 
 			pFields(36).Tipo = "65"
 			pFields(36).Denominacao = "Municipio IBGE"
@@ -643,7 +638,7 @@ Module modDec
 			pFields(36).HasDomain = False
 			pFields(36).Obrigatorio = False
 			pFields(36).Disabled = False
-			pFields(36).ErrType = 2
+			pFields(36).ErrType = ERR_TYPE.Rejeicao
 
 			'TR66
 			pFields(37).Tipo = "66"
@@ -657,7 +652,7 @@ Module modDec
 			pFields(37).HasDomain = False
 			pFields(37).Obrigatorio = False
 			pFields(37).Disabled = True
-			pFields(37).ErrType = 2
+			pFields(37).ErrType = ERR_TYPE.Rejeicao
 
 			pFields(38).Tipo = "66"
 			pFields(38).Denominacao = "CNPJ/CPF"
@@ -669,7 +664,7 @@ Module modDec
 			pFields(38).HasDomain = False
 			pFields(38).Obrigatorio = True
 			pFields(38).Disabled = False
-			pFields(38).ErrType = 2
+			pFields(38).ErrType = ERR_TYPE.Rejeicao
 
 			pFields(39).Tipo = "66"
 			pFields(39).Denominacao = "IE"
@@ -681,7 +676,7 @@ Module modDec
 			pFields(39).HasDomain = False
 			pFields(39).Obrigatorio = False
 			pFields(39).Disabled = False
-			pFields(39).ErrType = 2
+			pFields(39).ErrType = ERR_TYPE.Rejeicao
 
 			pFields(40).Tipo = "66"
 			pFields(40).Denominacao = "Período de Referência"
@@ -693,7 +688,7 @@ Module modDec
 			pFields(40).HasDomain = False
 			pFields(40).Obrigatorio = True
 			pFields(40).Disabled = False
-			pFields(40).ErrType = 2
+			pFields(40).ErrType = ERR_TYPE.Rejeicao
 
 			pFields(41).Tipo = "66"
 			pFields(41).Denominacao = "Montante de Cartão de Crédito"
@@ -705,7 +700,7 @@ Module modDec
 			pFields(41).HasDomain = False
 			pFields(41).Obrigatorio = False
 			pFields(41).Disabled = False
-			pFields(41).ErrType = 2
+			pFields(41).ErrType = ERR_TYPE.Rejeicao
 
 			pFields(42).Tipo = "66"
 			pFields(42).Denominacao = "Montante de Cartão de Débito"
@@ -717,7 +712,7 @@ Module modDec
 			pFields(42).HasDomain = False
 			pFields(42).Obrigatorio = False
 			pFields(42).Disabled = False
-			pFields(42).ErrType = 2
+			pFields(42).ErrType = ERR_TYPE.Rejeicao
 
 			'TR90
 			pFields(43).Tipo = "90"
@@ -732,7 +727,7 @@ Module modDec
 			pFields(43).HasDomain = False
 			pFields(43).Obrigatorio = False
 			pFields(43).Disabled = True
-			pFields(43).ErrType = 2
+			pFields(43).ErrType = ERR_TYPE.Rejeicao
 
 			pFields(44).Tipo = "90"
 			pFields(44).Denominacao = "CNPJ/MF"
@@ -744,7 +739,7 @@ Module modDec
 			pFields(44).HasDomain = False
 			pFields(44).Obrigatorio = True
 			pFields(44).Disabled = True
-			pFields(44).ErrType = 2
+			pFields(44).ErrType = ERR_TYPE.Rejeicao
 
 			pFields(45).Tipo = "90"
 			pFields(45).Denominacao = "IE"
@@ -756,7 +751,7 @@ Module modDec
 			pFields(45).HasDomain = False
 			pFields(45).Obrigatorio = False
 			pFields(45).Disabled = True
-			pFields(45).ErrType = 2
+			pFields(45).ErrType = ERR_TYPE.Rejeicao
 
 			pFields(46).Tipo = "90"
 			pFields(46).Denominacao = "Tipo Registro Totalizado"
@@ -770,7 +765,7 @@ Module modDec
 			pFields(46).HasDomain = False
 			pFields(46).Obrigatorio = False
 			pFields(46).Disabled = False
-			pFields(46).ErrType = 2
+			pFields(46).ErrType = ERR_TYPE.Rejeicao
 
 			pFields(47).Tipo = "90"
 			pFields(47).Denominacao = "Total de Registros 65"
@@ -782,7 +777,7 @@ Module modDec
 			pFields(47).HasDomain = False
 			pFields(47).Obrigatorio = False
 			pFields(47).Disabled = False
-			pFields(47).ErrType = 2
+			pFields(47).ErrType = ERR_TYPE.Rejeicao
 
 			pFields(48).Tipo = "90"
 			pFields(48).Denominacao = "Tipo Registro Totalizado"
@@ -794,7 +789,7 @@ Module modDec
 			pFields(48).HasDomain = False
 			pFields(48).Obrigatorio = False
 			pFields(48).Disabled = False
-			pFields(48).ErrType = 2
+			pFields(48).ErrType = ERR_TYPE.Rejeicao
 
 			pFields(49).Tipo = "90"
 			pFields(49).Denominacao = "Total de Registros 66"
@@ -806,7 +801,7 @@ Module modDec
 			pFields(49).HasDomain = False
 			pFields(49).Obrigatorio = False
 			pFields(49).Disabled = False
-			pFields(49).ErrType = 2
+			pFields(49).ErrType = ERR_TYPE.Rejeicao
 
 			pFields(50).Tipo = "90"
 			pFields(50).Denominacao = "Total Geral"
@@ -819,7 +814,7 @@ Module modDec
 			pFields(50).HasDomain = False
 			pFields(50).Obrigatorio = False
 			pFields(50).Disabled = False
-			pFields(50).ErrType = 2
+			pFields(50).ErrType = ERR_TYPE.Rejeicao
 
 			pFields(51).Tipo = "90"
 			pFields(51).Denominacao = "Total de Registros"
@@ -831,7 +826,7 @@ Module modDec
 			pFields(51).HasDomain = False
 			pFields(51).Obrigatorio = False
 			pFields(51).Disabled = False
-			pFields(51).ErrType = 2
+			pFields(51).ErrType = ERR_TYPE.Rejeicao
 
 			pFields(52).Tipo = "90"
 			pFields(52).Denominacao = "Total de Registros 90"
@@ -844,7 +839,7 @@ Module modDec
 			pFields(52).HasDomain = False
 			pFields(52).Obrigatorio = False
 			pFields(52).Disabled = False
-			pFields(52).ErrType = 2
+			pFields(52).ErrType = ERR_TYPE.Rejeicao
 
 		Catch oExcept As Exception
 			' The failure is logged with the module and method name, then rethrown, so a caller
