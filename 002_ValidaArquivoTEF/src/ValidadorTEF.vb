@@ -219,12 +219,12 @@ Public Class ValidadorTEF
         Dim bEndRead As Boolean
         Dim sRow As String = ""
         Dim sLastRow As String = ""
-        Dim sTR As String
+        Dim sLinha As String
         Dim file As Short
         Dim oDtIniCheck As System.DateTime
         Dim oDtFimCheck As System.DateTime
         Dim oDtTemp As System.DateTime
-        Dim sTR65DtOld As String
+        Dim sTR65Valor As String
         Dim s As Double
         Dim bRejeicao As Boolean
         Dim iAcumPeriodoIdx As Short
@@ -250,17 +250,17 @@ Public Class ValidadorTEF
                 ' is running.
                 System.Windows.Forms.Application.DoEvents()
                 n = n + 1
-                sTR = LineInput(file)
+                sLinha = LineInput(file)
 
                 ' Lines starting with ';' are skipped without touching sLastRow or any type total,
                 ' but n still counts them. Reported line numbers therefore match the physical
                 ' file.
-                If Left(sTR, 1) = ";" Then
+                If Left(sLinha, 1) = ";" Then
                     GoTo ProxReg
 
                 End If
 
-                sRow = sTR
+                sRow = sLinha
 
                 ' The first two characters are the record type. A non-numeric type is rejected
                 ' (63), and the line still becomes sLastRow.
@@ -585,9 +585,9 @@ Public Class ValidadorTEF
 
 
                                 'faz validacao dos campos
-                                sTR65DtOld = Mid(sRow, pFields(29).PosIni, pFields(29).Tamanho)
+                                sTR65Valor = Mid(sRow, pFields(29).PosIni, pFields(29).Tamanho)
                                 'trata acumulado invalido como registro 66 nao encontrado
-                                If Not IsNumeric(sTR65DtOld) Or InStr(1, sTR65DtOld, " ") > 0 Or InStr(1, sTR65DtOld, ",") > 0 Or InStr(1, sTR65DtOld, ".") > 0 Then
+                                If Not IsNumeric(sTR65Valor) Or InStr(1, sTR65Valor, " ") > 0 Or InStr(1, sTR65Valor, ",") > 0 Or InStr(1, sTR65Valor, ".") > 0 Then
                                     ' A bad value in layout field 29 rejects the line before
                                     ' ValidaLinha and before accumulation. Its period therefore
                                     ' never enters the accumulator.
@@ -1166,7 +1166,7 @@ ProxReg:
     Private Function PreValida() As Boolean
         Dim srArquivo As StreamReader
         Dim sTexto As String
-        Dim sABRM As String
+        Dim sTipoRegistro As String
         Dim i As Integer
         Dim bits As TYP_BUFFER
         Dim iSgl As Short
@@ -1189,8 +1189,8 @@ ProxReg:
             ' string. An empty file therefore gets error 50.
             sTexto = srArquivo.ReadLine() '1o registro
 
-            sABRM = Left(sTexto, 2)
-            If sABRM <> "10" Then
+            sTipoRegistro = Left(sTexto, 2)
+            If sTipoRegistro <> "10" Then
                 '1 Reg tam 1
                 Call AddErr(1, 10, ERR_TYPE.Rejeicao, 50, "10", CStr(1))
 
@@ -1206,8 +1206,8 @@ ProxReg:
 
                 sTexto = srArquivo.ReadLine() '2o registro
 
-                sABRM = Left(sTexto, 2)
-                If sABRM <> "11" Then
+                sTipoRegistro = Left(sTexto, 2)
+                If sTipoRegistro <> "11" Then
                     '1 Reg tam 1
                     Call AddErr(2, 11, ERR_TYPE.Rejeicao, 52, "11", CStr(1))
 
@@ -1226,7 +1226,7 @@ ProxReg:
 
                     oFile.DateTime = System.IO.File.GetLastWriteTime(oFile.PathName)
 
-                    oFile.Syze = FileLen(oFile.PathName)
+                    oFile.Size = FileLen(oFile.PathName)
 
                     xwResultado.WriteStartElement("DadosDLL")
                     xwResultado.WriteElementString("VersaoDLL", Me.GetType.Assembly.GetName.Version.ToString())
@@ -1235,7 +1235,7 @@ ProxReg:
                     xwResultado.WriteStartElement("DadosArquivo")
 
                     xwResultado.WriteElementString("NomeArquivo", oFile.PathName)
-                    xwResultado.WriteElementString("Tamanho", CStr(oFile.Syze))
+                    xwResultado.WriteElementString("Tamanho", CStr(oFile.Size))
                     xwResultado.WriteElementString("CNPJ", oTR10.CNPJ)
 
                     xwResultado.WriteElementString("IE", oTR10.IE)
@@ -1312,8 +1312,8 @@ ProxReg:
                         sTexto = srArquivo.ReadLine()
 
 
-                        sABRM = Left(sTexto, 2)
-                        If Not IsNumeric(sABRM) Then
+                        sTipoRegistro = Left(sTexto, 2)
+                        If Not IsNumeric(sTipoRegistro) Then
                             Call AddErr(3, 65, ERR_TYPE.Rejeicao, 63, "65", CStr(3), 0)
                             LoadErr()
                             oSummTR10.Total = 1
@@ -1321,9 +1321,9 @@ ProxReg:
                             CalculaResumo()
                             MontaResultado()
                         Else
-                            If IsNumeric(sABRM) Then
+                            If IsNumeric(sTipoRegistro) Then
 
-                                If CDbl(sABRM) = 65 Then
+                                If CDbl(sTipoRegistro) = 65 Then
 
 
                                     ' The UF of the first 65 becomes the reference for the file.
@@ -1383,7 +1383,7 @@ ProxReg:
                                     End If
 
 
-                                ElseIf CDbl(sABRM) = 90 Then
+                                ElseIf CDbl(sTipoRegistro) = 90 Then
                                     ' Setting i to 0 lets a file with no detail pass the i > 27
                                     ' check.
                                     i = 0 'arquivode alem mar, sem controle de abrangencia geografica
@@ -1400,10 +1400,10 @@ ProxReg:
                                     oSummTR10.Total = 1
                                     oSummTR11.Total = 1
 
-                                    If IsNumeric(sABRM) Then
-                                        If CDbl(sABRM) = 65 Then
+                                    If IsNumeric(sTipoRegistro) Then
+                                        If CDbl(sTipoRegistro) = 65 Then
                                             oSummTR65.Total = 1
-                                        ElseIf CDbl(sABRM) = 90 Then
+                                        ElseIf CDbl(sTipoRegistro) = 90 Then
                                             oSummTR90.Total = 1
                                         End If
 

@@ -72,7 +72,7 @@ Module modDec
 
 	Structure TYP_FILE
 		Dim RowsCount As Integer
-		Dim Syze As Double
+		Dim Size As Double
 		Dim CRC As String
 		Dim DateTime As Date
 		Dim PathName As String

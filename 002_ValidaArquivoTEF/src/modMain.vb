@@ -50,23 +50,23 @@ Partial Module modMain
     End Function
 
     Public Function CheckDate(ByVal sValue As String, ByVal sFormat As String) As Boolean
-        Dim iPos1 As Short, iLenn As Short, sData As String
+        Dim iPos1 As Short, iLen As Short, sData As String
         sData = ""
         Try
             sFormat = LCase(sFormat)
             ' Positions found in sFormat are used as positions in sValue. For example, format
             ' "ddmmyyyy" with "15012024" builds "2024-01-15".
             iPos1 = InStr(1, sFormat, "yyyy", CompareMethod.Binary)
-            iLenn = 4
+            iLen = 4
             If iPos1 = 0 Then
                 iPos1 = InStr(1, sFormat, "yy", CompareMethod.Binary)
-                iLenn = 2
+                iLen = 2
             End If
             If iPos1 > 0 Then
-                sData = Mid(sValue, iPos1, iLenn)
+                sData = Mid(sValue, iPos1, iLen)
                 ' A two-digit year takes its century from DateSerial (00-29 as 2000-2029, 30-99 as
                 ' 1930-1999), so the year checks below read four digits.
-                If iLenn = 2 And sData Like "##" Then sData = CStr(Year(DateSerial(CInt(sData), 1, 1)))
+                If iLen = 2 And sData Like "##" Then sData = CStr(Year(DateSerial(CInt(sData), 1, 1)))
                 iPos1 = InStr(1, sFormat, "mm", CompareMethod.Binary)
                 If iPos1 > 0 Then
                     sData = sData & "-" & Mid(sValue, iPos1, 2)
@@ -116,7 +116,7 @@ exit_function:
     End Function
 
     Public Function CheckCPF(ByRef CPF As String) As Boolean
-        Dim soma As Short, NextExample As Short, DV As Short
+        Dim soma As Short, i As Short, DV As Short
         ' Only exactly 11 characters are accepted, so formatted input with dots or a dash fails.
         ' Val turns non-digits into 0 instead of throwing.
         If Len(CPF) <> 11 Then
@@ -125,9 +125,9 @@ exit_function:
         End If
 
         soma = 0
-        For NextExample = 1 To 9
-            soma = soma + (CDbl(Val(Mid(CPF, NextExample, 1)))) * (11 - NextExample)
-        Next NextExample
+        For i = 1 To 9
+            soma = soma + (CDbl(Val(Mid(CPF, i, 1)))) * (11 - i)
+        Next i
 
         ' This is soma mod 11. Results of 10 or 11 become check digit 0.
         DV = 11 - (soma - Int(soma / 11) * 11)
@@ -139,9 +139,9 @@ exit_function:
         End If
 
         soma = 0
-        For NextExample = 1 To 10
-            soma = soma + (CDbl(Val(Mid(CPF, NextExample, 1)))) * (12 - NextExample)
-        Next NextExample
+        For i = 1 To 10
+            soma = soma + (CDbl(Val(Mid(CPF, i, 1)))) * (12 - i)
+        Next i
 
         DV = 11 - (soma - Int(soma / 11) * 11)
         If DV = 10 Or DV = 11 Then DV = 0
@@ -156,11 +156,11 @@ exit_function:
 
     Function Encrypt(ByRef Strg As String, ByRef Password As String) As String
         On Error Resume Next
-        Dim hstrg As String, descriptografado As String
-        Dim temp As String, pwd As String, encriptado As Short
+        Dim hstrg As String, criptografado As String
+        Dim temp As String, pwd As String, chave As Short
         Dim i As Short, j As Short, cypher As Short, character As Short
         hstrg = ""
-        descriptografado = ""
+        criptografado = ""
         pwd = ""
         j = 1
         ' The key is the password's character codes written as decimal text, so "AB" gives "6566".
@@ -169,27 +169,27 @@ exit_function:
             pwd = pwd & Asc(Mid(Password, i, 1))
         Next i
         For i = 1 To Len(Strg)
-            encriptado = Asc(Mid(pwd, j, 1))
+            chave = Asc(Mid(pwd, j, 1))
             j = j + 1
             If j > Len(pwd) Then j = 1
             character = Asc(Mid(Strg, i, 1))
-            cypher = CShort(encriptado Xor character)
+            cypher = CShort(chave Xor character)
             ' Each character becomes two hex digits while the XOR stays below 256, which is the
             ' layout Decrypt reads.
             hstrg = Hex(cypher)
             If Len(hstrg) < 2 Then
                 hstrg = "0" & hstrg
             End If
-            descriptografado = descriptografado & hstrg
+            criptografado = criptografado & hstrg
         Next i
-        Encrypt = descriptografado
+        Encrypt = criptografado
     End Function
 
     Function Decrypt(ByRef Strg As String, ByRef Password As String) As String
         On Error Resume Next
         Dim hstrg As String
         Dim descriptografado As String, temp As String
-        Dim pwd As String, encriptado As Short, i As Short
+        Dim pwd As String, chave As Short, i As Short
         Dim j As Short, cypher As Short, character As Short
         hstrg = ""
         descriptografado = ""
@@ -202,12 +202,12 @@ exit_function:
         Next i
         ' The input is read two hex digits at a time, one per original character.
         For i = 1 To Len(Strg) Step 2
-            encriptado = Asc(Mid(pwd, j, 1))
+            chave = Asc(Mid(pwd, j, 1))
             j = j + 1
             If j > Len(pwd) Then j = 1
             hstrg = Mid(Strg, i, 2)
             cypher = CShort(Val("&H" & hstrg))
-            character = CShort(encriptado Xor cypher)
+            character = CShort(chave Xor cypher)
             descriptografado = descriptografado & Chr(character)
         Next i
         Decrypt = descriptografado
