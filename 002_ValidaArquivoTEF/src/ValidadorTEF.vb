@@ -93,10 +93,8 @@ Public Class ValidadorTEF
     End Sub
 
     Private Sub IniciarValidacao(ByRef pArquivoTEF As String)
-        Dim TextoTR65 As String
         Try
             gbValidandoArq = False
-            TextoTR65 = "MIDIA_GERADA_"
             Call ArquivoValido(pArquivoTEF) 'valida pelo Layout, ate ficar ok
         Catch ex As Exception
             Call RegistraErro(My.Application.Info.Title, sNomeClasse, System.Reflection.MethodBase.GetCurrentMethod.Name, "", "", Err.Number, ex.Message, Err.Source, Erl)
@@ -472,7 +470,7 @@ Public Class ValidadorTEF
                                         If Not Val(Mid(sRow, 106, 7)) = 0 Then
                                             ' Seven digits always fit in Integer, so this
                                             ' conversion cannot overflow for a field this long.
-                                            iMunIbge = CInt(CLng(Trim(Mid(sRow, 106, 7))))
+                                            iMunIbge = CInt(Trim(Mid(sRow, 106, 7)))
 
                                             If Not oMunIbge.ValidaMunIbge(iMunIbge) Then
                                                 Call AddErr(n, 0, ERR_TYPE.Rejeicao, 38, "65", sRow, 36)
@@ -1168,7 +1166,6 @@ ProxReg:
         Dim sTexto As String
         Dim sTipoRegistro As String
         Dim i As Integer
-        Dim bits As TYP_BUFFER
         Dim iSgl As Short
         Dim sAux1 As String
         Dim sAux2 As String
@@ -1199,10 +1196,9 @@ ProxReg:
                 Call AddErr(1, 10, ERR_TYPE.Rejeicao, 51, "10", CStr(1))
             Else
 
-                bits.Value = sTexto
                 ' oTR10 is filled from the raw first line. The header checks in ValidaRegs read
                 ' from it instead of re-parsing the line.
-                oTR10.LSet(bits.Value)
+                oTR10.LSet(sTexto)
 
                 sTexto = srArquivo.ReadLine() '2o registro
 
@@ -1217,8 +1213,7 @@ ProxReg:
                 Else
 
 
-                    bits.Value = sTexto
-                    oTR11.LSet(bits.Value)
+                    oTR11.LSet(sTexto)
 
 
                     'set information about the file
@@ -1280,14 +1275,11 @@ ProxReg:
 
                     xwResultado.WriteEndElement()
 
-                    bits.Value = oTR10.Value
+                    'linhas rejeitadas nao vao para o comparativo.
+                    Call ValidaLinha(oTR10.Value, "10", 1)
 
                     'linhas rejeitadas nao vao para o comparativo.
-                    Call ValidaLinha(bits.Value, "10", 1)
-                    bits.Value = oTR11.Value
-
-                    'linhas rejeitadas nao vao para o comparativo.
-                    Call ValidaLinha(bits.Value, "11", 2)
+                    Call ValidaLinha(oTR11.Value, "11", 2)
 
                     ' Any rejection in the two header lines ends validation here. The result gets
                     ' the error list and the summary, and PreValida returns False.
@@ -1441,8 +1433,6 @@ ProxReg:
     End Function
 
     Private Sub MontaResultado()
-        Dim sTemp(40) As String
-
         Try
             xwResultado.WriteStartElement("Resumo")
             xwResultado.WriteStartElement("Registros")
@@ -1525,11 +1515,9 @@ ProxReg:
         Dim i As Integer
         Dim rej As Integer
         Dim adv As Integer
-        Dim sTemp As String
 
         rej = 0
         adv = 0
-        sTemp = ""
 
         Try
             If ErrorsCount > 0 Then
@@ -1587,7 +1575,7 @@ ProxReg:
             End If
 
         Catch ex As Exception
-            Call RegistraErro(My.Application.Info.Title, sNomeClasse, System.Reflection.MethodBase.GetCurrentMethod.Name, "", sTemp, Err.Number, ex.Message, Err.Source, Erl)
+            Call RegistraErro(My.Application.Info.Title, sNomeClasse, System.Reflection.MethodBase.GetCurrentMethod.Name, "", "", Err.Number, ex.Message, Err.Source, Erl)
             Throw New System.ApplicationException(ex.Message, ex.InnerException)
         End Try
     End Sub

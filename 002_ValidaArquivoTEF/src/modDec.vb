@@ -66,9 +66,6 @@ Module modDec
 		Dim Key As Short
 		Dim Value As String
 	End Structure
-	Structure TYP_BUFFER
-		Dim Value As String
-	End Structure
 
 	Structure TYP_FILE
 		Dim RowsCount As Integer

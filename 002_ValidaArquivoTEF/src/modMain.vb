@@ -126,7 +126,7 @@ exit_function:
 
         soma = 0
         For i = 1 To 9
-            soma = soma + (CDbl(Val(Mid(CPF, i, 1)))) * (11 - i)
+            soma = soma + Val(Mid(CPF, i, 1)) * (11 - i)
         Next i
 
         ' This is soma mod 11. Results of 10 or 11 become check digit 0.
@@ -140,7 +140,7 @@ exit_function:
 
         soma = 0
         For i = 1 To 10
-            soma = soma + (CDbl(Val(Mid(CPF, i, 1)))) * (12 - i)
+            soma = soma + Val(Mid(CPF, i, 1)) * (12 - i)
         Next i
 
         DV = 11 - (soma - Int(soma / 11) * 11)
@@ -157,7 +157,7 @@ exit_function:
     Function Encrypt(ByRef Strg As String, ByRef Password As String) As String
         On Error Resume Next
         Dim hstrg As String, criptografado As String
-        Dim temp As String, pwd As String, chave As Short
+        Dim pwd As String, chave As Short
         Dim i As Short, j As Short, cypher As Short, character As Short
         hstrg = ""
         criptografado = ""
@@ -173,7 +173,7 @@ exit_function:
             j = j + 1
             If j > Len(pwd) Then j = 1
             character = Asc(Mid(Strg, i, 1))
-            cypher = CShort(chave Xor character)
+            cypher = chave Xor character
             ' Each character becomes two hex digits while the XOR stays below 256, which is the
             ' layout Decrypt reads.
             hstrg = Hex(cypher)
@@ -188,12 +188,11 @@ exit_function:
     Function Decrypt(ByRef Strg As String, ByRef Password As String) As String
         On Error Resume Next
         Dim hstrg As String
-        Dim descriptografado As String, temp As String
+        Dim descriptografado As String
         Dim pwd As String, chave As Short, i As Short
         Dim j As Short, cypher As Short, character As Short
         hstrg = ""
         descriptografado = ""
-        temp = ""
         pwd = ""
         j = 1
         ' This must derive the key exactly as Encrypt does, or the XOR does not undo.
@@ -207,7 +206,7 @@ exit_function:
             If j > Len(pwd) Then j = 1
             hstrg = Mid(Strg, i, 2)
             cypher = CShort(Val("&H" & hstrg))
-            character = CShort(chave Xor cypher)
+            character = chave Xor cypher
             descriptografado = descriptografado & Chr(character)
         Next i
         Decrypt = descriptografado
@@ -249,7 +248,7 @@ exit_function:
     End Function
 
     Public Sub Inc(ByRef Var As Integer, Optional ByRef Value As Short = 1)
-        Var = CDbl(Val(Var)) + CDbl(Val(CStr(Value)))
+        Var = Var + Value
     End Sub
 
     Public Function GetVersionApp() As String
