@@ -16,7 +16,7 @@ Public Class Module1
             i = i + 1
         Loop
     End Sub
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub Module1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Dim commandLineArgs() As String = System.Environment.GetCommandLineArgs()
         Dim tempoDeExecucao As Long
         Dim iTempo, fTempo As Date
